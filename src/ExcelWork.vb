@@ -47,7 +47,7 @@ Public Class ExcelWork
 
         '開始位置判定
         sStart = sStartCellName
-        ' Parsing, writing and closing Excel only run when a start cell name is given.
+        ' Parsing and writing only run when a start cell name is given.
         If sStart <> "" Then
 
             ' The first two characters tell a one-letter column ("B3") from a two-letter column
@@ -173,8 +173,10 @@ Public Class ExcelWork
                     MessageBox.Show("書き出しが完了しました。", "確認")
                     'ブックを保存
                     oBook.Save()
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(wsData)
 
                 End If
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(ws)
             Next
 
             ' xlDst is only set when the sheet was found. ReleaseComObject throws on Nothing, so
@@ -186,18 +188,18 @@ Public Class ExcelWork
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(xlDst)
             End If
 
-            'Excelを閉じる
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oSheets)
-            ' False closes without saving again. Changes were already saved when the sheet was
-            ' found and are discarded otherwise.
-            oBook.Close(False)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oBook)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oBooks)
-            ' Quit comes before the Application object is released, so the Excel process can end.
-            oExcel.Quit()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcel)
-
         End If
+
+        'Excelを閉じる
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(oSheets)
+        ' False closes without saving again. Changes were already saved when the sheet was
+        ' found and are discarded otherwise.
+        oBook.Close(False)
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(oBook)
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(oBooks)
+        ' Quit comes before the Application object is released, so the Excel process can end.
+        oExcel.Quit()
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcel)
 
     End Sub
 
@@ -343,6 +345,7 @@ Public Class ExcelWork
                     System.Runtime.InteropServices.Marshal.ReleaseComObject(xlDst)
 
                 End If
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(ws)
             Next
 
             ' No sheet of that name exists, so one is added, named and filled with the same
@@ -418,9 +421,6 @@ Public Class ExcelWork
 
             End If
 
-
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oSheet)
-
             ' If the dialog is cancelled, the workbook is never saved, and Close(False) below
             ' discards it.
             If Form1.SaveFileDialog1.ShowDialog() = DialogResult.OK Then
@@ -430,16 +430,17 @@ Public Class ExcelWork
 
             End If
 
-            oBook.Close(False)
-
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oBook)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oBooks)
-            ' Quit comes before the Application object is released, so the Excel process can end.
-            oExcel.Quit()
-
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcel)
-
         End If
+
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(oSheet)
+        oBook.Close(False)
+
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(oBook)
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(oBooks)
+        ' Quit comes before the Application object is released, so the Excel process can end.
+        oExcel.Quit()
+
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcel)
 
     End Sub
 
