@@ -212,7 +212,7 @@ Public Class ExcelWork
         Dim oExcel As Excel.Application = Nothing
         Dim oBooks As Excel.Workbooks = Nothing
         Dim oBook As Excel.Workbook = Nothing
-        Dim oSheet As Excel.Sheets = Nothing
+        Dim oSheets As Excel.Sheets = Nothing
         Dim xlDst As Excel.Range = Nothing
 
 
@@ -225,7 +225,7 @@ Public Class ExcelWork
         oBook = oBooks.Add()
 
         'ブックの選択
-        oSheet = oBook.Sheets
+        oSheets = oBook.Sheets
         Dim newSh As Excel.Worksheet
 
         Dim iStartX, iStartY As Integer
@@ -276,7 +276,7 @@ Public Class ExcelWork
             '確認ビット初期化
             Dim iChk As Integer = 0
             '最後に一つ選択として保留
-            For Each ws As Excel.Worksheet In oSheet
+            For Each ws As Excel.Worksheet In oSheets
                 Dim wsName As String = ws.Name
 
                 ' A new workbook only holds its default sheets, so this matches only when
@@ -353,7 +353,7 @@ Public Class ExcelWork
             If iChk = 0 Then
                 '指定シートが見つからないときの処理
                 '新しいシートを作成する処理
-                newSh = oSheet.Add()
+                newSh = oSheets.Add()
 
                 'name設定
                 '保存先のSheetNameに挿入
@@ -432,7 +432,7 @@ Public Class ExcelWork
 
         End If
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(oSheet)
+        System.Runtime.InteropServices.Marshal.ReleaseComObject(oSheets)
         oBook.Close(False)
 
         System.Runtime.InteropServices.Marshal.ReleaseComObject(oBook)
