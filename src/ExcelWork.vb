@@ -56,7 +56,7 @@ Public Class ExcelWork
             py_col = Microsoft.VisualBasic.Right(py_row, 1)
 
             If Char.IsLetter(py_col) = False Then
-                Dim py_len As String
+                Dim py_len As Integer
                 py_len = Microsoft.VisualBasic.Len(sStart)
 
                 py_col = Microsoft.VisualBasic.Left(py_row, 1)
@@ -69,7 +69,7 @@ Public Class ExcelWork
 
 
             ElseIf Char.IsLetter(py_col) = True Then
-                Dim py_len As String
+                Dim py_len As Integer
                 py_len = Microsoft.VisualBasic.Len(sStart)
 
                 py_col = Microsoft.VisualBasic.Left(py_row, 1)
@@ -246,7 +246,7 @@ Public Class ExcelWork
             py_col = Microsoft.VisualBasic.Right(py_row, 1)
 
             If Char.IsLetter(py_col) = False Then
-                Dim py_len As String
+                Dim py_len As Integer
                 py_len = Microsoft.VisualBasic.Len(sStart)
 
                 py_col = Microsoft.VisualBasic.Left(py_row, 1)
@@ -256,7 +256,7 @@ Public Class ExcelWork
 
 
             ElseIf Char.IsLetter(py_col) = True Then
-                Dim py_len As String
+                Dim py_len As Integer
                 py_len = Microsoft.VisualBasic.Len(sStart)
 
                 py_col = Microsoft.VisualBasic.Left(py_row, 1)
