@@ -41,7 +41,6 @@ Public Class ExcelWork
         '文字判定、ポイントの求めるため
         Dim py_sstring As String = "abcdefghijklmnopqrstuvwxyz"
 
-        Dim iStartCell As Integer = 0
         Dim py_col, py_row, sStart As String
 
 
@@ -65,7 +64,6 @@ Public Class ExcelWork
                 iStartX = InStr(1, py_sstring, py_col, CompareMethod.Text)
                 ' The row is everything after the column letter, so "B12" gives 12.
                 iStartY = Microsoft.VisualBasic.Right(sStart, py_len - 1)
-                iStartCell = 1
 
 
             ElseIf Char.IsLetter(py_col) = True Then
@@ -84,7 +82,6 @@ Public Class ExcelWork
                 iStartX = py_colX * 26 + py_colY
                 ' The row is everything after the two column letters, so "AB12" gives 12.
                 iStartY = Microsoft.VisualBasic.Right(sStart, py_len - 2)
-                iStartCell = 1
 
             End If
 
@@ -232,7 +229,6 @@ Public Class ExcelWork
         '文字判定、ポイントの求めるため
         Dim py_sstring As String = "abcdefghijklmnopqrstuvwxyz"
 
-        Dim iStartCell As Integer = 0
         Dim py_col, py_row, sStart As String
 
         '開始位置判定
@@ -252,7 +248,6 @@ Public Class ExcelWork
                 py_col = Microsoft.VisualBasic.Left(py_row, 1)
                 iStartX = InStr(1, py_sstring, py_col, CompareMethod.Text)
                 iStartY = Microsoft.VisualBasic.Right(sStart, py_len - 1)
-                iStartCell = 1
 
 
             ElseIf Char.IsLetter(py_col) = True Then
@@ -268,7 +263,6 @@ Public Class ExcelWork
 
                 iStartX = py_colX * 26 + py_colY
                 iStartY = Microsoft.VisualBasic.Right(sStart, py_len - 2)
-                iStartCell = 1
 
             End If
 
