@@ -95,15 +95,14 @@ Public Class ExcelWork
                 If wsName = sSheetName Then
 
                     '同じシート名があった
-                    Dim wsData As Excel.Worksheet = oSheets(sSheetName)
 
                     'ここでは常にセルを指定します。
-                    xlDst = wsData.Cells
+                    xlDst = ws.Cells
                     ' Marks the sheet as found. This decides below between the not-found message
                     ' and releasing xlDst.
                     iChk = 1
 
-                    With wsData
+                    With ws
 
                         ' iW is 1 when a name column is written, which shifts the area columns one
                         ' place right.
@@ -170,7 +169,6 @@ Public Class ExcelWork
                     MessageBox.Show("書き出しが完了しました。", "確認")
                     'ブックを保存
                     oBook.Save()
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(wsData)
 
                 End If
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(ws)

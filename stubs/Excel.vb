@@ -63,12 +63,6 @@ Public Class Sheets
         xlBook = book
     End Sub
 
-    Default Public ReadOnly Property Item(Index As Object) As Object
-        Get
-            Return New Worksheet(xlBook.Worksheet(CStr(Index)))
-        End Get
-    End Property
-
     Public Function Add() As Object
         Return New Worksheet(xlBook.AddWorksheet("Sheet" & (xlBook.Worksheets.Count + 1)))
     End Function
